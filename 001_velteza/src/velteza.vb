@@ -76,8 +76,8 @@ Public Class velteza
         While i <= total
             ' Only string arguments (5005) are appended after the registration lines. Arguments of
             ' any other type are ignored.
-            If args.AsArray.Item(i).TypeCode = 5005 Then
-                r.Add(args.AsArray.Item(i).Value)
+            If args.AsArray(i).TypeCode = 5005 Then
+                r.Add(args.AsArray(i).Value)
             End If
             i = i + 1
         End While
