@@ -134,9 +134,9 @@ Public Class clsReadExcel
 
             UnitOfMeasure = ExcelWorkSheet.Range(CellName).Value
 
-            If UnitOfMeasure = "English" Then
-                ' Only the exact text "English" selects the English data sheet; any other value,
-                ' blank included, selects the metric sheet.
+            If UCase(UnitOfMeasure) = "ENGLISH" Then
+                ' "English" in any case, such as the "ENGLISH" that SetExcel writes, selects the
+                ' English data sheet; any other value, blank included, selects the metric sheet.
                 DataWorkSheet = CType(ExcelSheets.Item("Data-English"), Microsoft.Office.Interop.Excel.Worksheet)
 
 

@@ -78,9 +78,9 @@ Public Class clsReadExcel
             Exit Sub
         End If
         UnitOfMeasure = ExcelWorkSheet.Range(cell_name).value
-        ' Exact, case-sensitive test. Any other value, including an empty cell, selects the metric
-        ' data sheet.
-        If UnitOfMeasure = "English" Then
+        ' "English" in any case, such as the "ENGLISH" that SetExcel writes. Any other value,
+        ' including an empty cell, selects the metric data sheet.
+        If UCase(UnitOfMeasure) = "ENGLISH" Then
             DataWorkSheet = ExcelSheets("Data-English")
         Else
             DataWorkSheet = ExcelSheets("Data-Metric")

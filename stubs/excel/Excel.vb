@@ -143,7 +143,9 @@ Namespace Microsoft.Office.Interop.Excel
             Set(value As Object)
                 Dim row As IRow = If(Sheet.GetRow(Address.Row), Sheet.CreateRow(Address.Row))
                 Dim current As ICell = If(row.GetCell(Address.Col), row.CreateCell(Address.Col))
-                ' As when typed into Excel: text that reads as a number becomes a number.
+                ' As when typed into Excel: the value replaces a formula, and text that reads as a number
+                ' becomes a number.
+                If current.CellType = CellType.Formula Then current.SetCellType(CellType.Blank)
                 If value Is Nothing Then
                     current.SetBlank()
                 ElseIf TypeOf value Is Boolean Then
