@@ -13,13 +13,13 @@ Public Class frmRegisterEmail
             MsgBox("Please enter the e-mail address to register")
             Exit Sub
         End If
-        Dim message As String = "mailto:" & SupportAddress & "?subject=" & Uri.EscapeDataString("Registration code request") & _
-            "&body=" & Uri.EscapeDataString("Please send me a registration code for the e-mail address " & email)
+        Dim request As String = "Please send me a registration code for the e-mail address " & email
         Try
-            Process.Start(message)
+            Process.Start("mailto:" & SupportAddress & "?subject=" & Uri.EscapeDataString("Registration code request") & _
+                "&body=" & Uri.EscapeDataString(request))
         Catch ex As Exception
-            MsgBox("Could not open a new mail message. Please write to " & SupportAddress & " for a registration code for " & email)
-            Exit Sub
+            ' No mail program could open the message: show it, so that it can be sent by hand.
+            MsgBox("Could not open a new mail message. Please send this to " & SupportAddress & ":" & vbCrLf & request)
         End Try
         Me.Hide()
     End Sub
