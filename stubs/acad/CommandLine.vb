@@ -5,6 +5,7 @@
 Imports System.Globalization
 Imports System.Reflection
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Runtime
 
@@ -15,6 +16,7 @@ Module CommandLine
             Console.Error.WriteLine("usage: mono acad.exe <plug-in dll>")
             Environment.Exit(2)
         End If
+        AddHandler Application.Idle, AddressOf EnableFormsOfHiddenDialogs
         Dim plugIn As Assembly = Assembly.LoadFrom(args(0))
         HostApplicationServices.PlugInFolder = IO.Path.GetDirectoryName(plugIn.Location)
 
@@ -50,6 +52,25 @@ Module CommandLine
             End If
             line = Console.ReadLine()
         End While
+    End Sub
+
+    ''' <summary>
+    ''' Mono's WinForms gives back the forms that a dialog disabled only when the dialog closes, not when
+    ''' it hides, which is how the plug-ins' dialogs end; so the host gives them back once it is hidden.
+    ''' </summary>
+    Private Sub EnableFormsOfHiddenDialogs(sender As Object, e As EventArgs)
+        Dim dialogs As ArrayList = GetType(Form).GetField("modal_dialogs", BindingFlags.NonPublic Or BindingFlags.Static)?.GetValue(Nothing)
+        If dialogs Is Nothing Then Exit Sub
+        For Each dialog As Form In dialogs.ToArray()
+            If Not dialog.Visible Then
+                Dim disabled As ArrayList = GetType(Form).GetField("disabled_by_showdialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+                For Each form As Form In disabled
+                    form.Enabled = True
+                Next
+                disabled.Clear()
+                dialogs.Remove(dialog)
+            End If
+        Next
     End Sub
 
     ''' <summary>The call's arguments as LISP hands them on: strings, integers, reals, nil, T and lists.</summary>
