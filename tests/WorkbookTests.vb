@@ -49,7 +49,7 @@ Public Class WorkbookTests
         Dim excel As clsReadExcel = LoadPicked(Calculator)
         Dim plugIn As velteza.velteza = PlugInWith(excel)
         Dim none As New ResultBuffer
-        Assert.Equal(New Object() {19.68}, Values(plugIn.velvilix_BedWidth(none)).Select(Function(v) Math.Round(v, 6)).Cast(Of Object).ToArray())
+        Assert.Equal(19.68, CDbl(Assert.Single(Values(plugIn.velvilix_BedWidth(none)))), 6)
         Assert.Equal(New Object() {4.0}, Values(plugIn.velvilix_NumberOfChambersLong(none)))
         Assert.Equal(New Object() {0.5, "ft"}, Values(plugIn.velvilix_StoneDepthAbove(none)))
         Assert.Equal(New Object() {"English"}, Values(plugIn.velvilix_units(none)))

@@ -100,30 +100,27 @@ Module CommandLine
     ''' <summary>A result as LISP prints it: nil, 1, 1.5, "text" or a list of these.</summary>
     Private Function ToLisp(result As Object) As String
         If TypeOf result Is ResultBuffer Then
-            Dim text As New Text.StringBuilder("(")
+            Dim text As String = ""
             For Each value In DirectCast(result, ResultBuffer).AsArray()
                 Select Case value.TypeCode
                     Case LispDataType.ListBegin
-                        text.Append("(")
+                        text &= "("
                         Continue For
                     Case LispDataType.ListEnd
-                        text.Length -= If(text(text.Length - 1) = " "c, 1, 0)
-                        text.Append(")")
+                        text = text.TrimEnd() & ")"
                     Case LispDataType.Nil
-                        text.Append("nil")
+                        text &= "nil"
                     Case LispDataType.T_atom
-                        text.Append("T")
+                        text &= "T"
                     Case LispDataType.Point3d
                         Dim point As Autodesk.AutoCAD.Geometry.Point3d = value.Value
-                        text.Append("(" & ToLisp(point.X) & " " & ToLisp(point.Y) & " " & ToLisp(point.Z) & ")")
+                        text &= "(" & ToLisp(point.X) & " " & ToLisp(point.Y) & " " & ToLisp(point.Z) & ")"
                     Case Else
-                        text.Append(ToLisp(value.Value))
+                        text &= ToLisp(value.Value)
                 End Select
-                text.Append(" ")
+                text &= " "
             Next
-            If text.Length = 1 Then Return "nil"
-            text.Length -= If(text(text.Length - 1) = " "c, 1, 0)
-            Return text.Append(")").ToString()
+            Return If(text = "", "nil", "(" & text.TrimEnd() & ")")
         ElseIf result Is Nothing Then
             Return "nil"
         ElseIf TypeOf result Is String Then
