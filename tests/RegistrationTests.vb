@@ -101,7 +101,7 @@ Public Class RegistrationTests
 
     <Fact>
     Sub J11_ShowRibbon_ReadsTheWorkspace()
-        velteza.velteza.HideShowHomeTabInCurrentWorkspace(New ResultBuffer)
+        Assert.Null(Record.Exception(Sub() velteza.velteza.HideShowHomeTabInCurrentWorkspace(New ResultBuffer)))
     End Sub
 
 End Class
