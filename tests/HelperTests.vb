@@ -36,6 +36,9 @@ Public Class HelperTests
         Assert.Equal(New Object() {"a", "b"}, Values(ceResultBuffer.GetGroup(list, "parts")))
         Assert.Equal(New Object() {-1, -1, "name", "chamber", -1, -1}, Values(ceResultBuffer.GetGroup(list, "inner")))
         Assert.Null(ceResultBuffer.GetGroup(list, "missing"))
+        Dim pair As New ResultBuffer
+        ceResultBuffer.AddStringToResult(pair, "name", "chamber")
+        Assert.Equal(New Object() {"chamber"}, Values(ceResultBuffer.GetGroup(AsArgument(pair), "name")))
     End Sub
 
     <Fact>

@@ -45,6 +45,22 @@ Public Class HydrocadTests
     End Sub
 
     <Fact>
+    Sub J2_Lines_AreReadAsTheReportPrintsThem_WhateverTheCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim reader As New clsHydrocadReader
+            reader.ChamberLengthLine("Effective Size= 762mmW x 305mmH => 0.18 m² x 2.17 mL = 0.39 m³ " & vbTab)
+            reader.ChambersRow0("4 Chambers/Row + 0.67' End Stone = 37' Base Length ")
+            reader.RowAdjustmentLine("=  1.350 + 0.356 = 1.706 Chamber Storage ")
+            Assert.Equal(New Object() {"metric", 2.17D, 4, 0.67D, 37D, 1.706D},
+                         New Object() {reader.MetricOrImperial, reader.ChamberLength, reader.MaxColumns, reader.EndStone, reader.BedLength, reader.VolumeofChamberStorage})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Sub J2_SetExcel_RefusesAnUnknownModelAndAMissingValue()
         Dim excel As New clsReadExcel(Calculator)
         Dim messages As New List(Of String)

@@ -97,6 +97,15 @@ Public Class RegistrationTests
         Assert.Equal({"Version Number|2.6", "This has not been registered.|", "Module|2026"}, rows.Take(3))
         Assert.Equal(4, rows.Count)
         Assert.StartsWith("Version Number V 2.6" & vbCrLf & "This has not been registered. " & vbCrLf & "Module 2026" & vbCrLf, copied)
+
+        ' Called from LISP without arguments, the function gets no buffer at all.
+        Dim shown As Boolean
+        Answer(Of frmAbout)(Sub(f)
+                                shown = True
+                                f.cmdOk.PerformClick()
+                            End Sub)
+        Call New velteza.velteza().Velvilix_net_About(Nothing)
+        Assert.True(shown)
     End Sub
 
     <Fact>

@@ -33,6 +33,18 @@ Public Class WorkbookTests
         excel.CheckValidity()
         Assert.False(excel.IsValid)
         Assert.Contains("No model by that name could be found", Assert.Single(messages))
+
+        ' A blank selection is refused too, and a blank row of the data table is passed over.
+        excel.ChosenModel = Nothing
+        CloseMessage(messages)
+        excel.CheckValidity()
+        Assert.False(excel.IsValid)
+        Assert.Contains("No model by that name could be found", messages.Last())
+        Dim data As Excel.Worksheet = GetPrivate(excel, "DataWorkSheet")
+        excel.ChosenModel = data.Range("A3").Value
+        data.Range("A2").Value = Nothing
+        excel.CheckValidity()
+        Assert.True(excel.IsValid)
         excel.CloseExcel()
     End Sub
 

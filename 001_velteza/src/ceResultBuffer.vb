@@ -118,7 +118,7 @@ Public Class ceResultBuffer
         Dim count As Integer
         Dim UpperIndex As Integer = rb.AsArray.GetUpperBound(0) - 1
 
-        If UpperIndex < 5 Then
+        If UpperIndex < 3 Then
             Exit Function
         End If
 

@@ -61,6 +61,7 @@ Public Class clsHydrocadReader
         Dim frmOpen As New frmOpenHydrocadFile
         frmOpen.ShowDialog()
         If frmOpen.ReturnValue <> "OK" Then
+            frmOpen.Dispose()
             Exit Sub
         End If
         Dim sFileName As String = frmOpen.txtExcelFile.Text
@@ -77,6 +78,7 @@ Public Class clsHydrocadReader
             sIn = objReader.ReadLine
             ' Each line goes to at most one parser, the first label it contains in this ElseIf
             ' order.
+            Try
             Do While Not (sIn Is Nothing)
                 'get Chamber Model
                 If sIn.Contains("Chamber Model") Then
@@ -94,9 +96,9 @@ Public Class clsHydrocadReader
                 ElseIf sIn.Contains("Chambers/Row") Then
                     Call ChambersRow0(sIn)
                     sIn = objReader.ReadLine()
-                    Call ChambersRow1(sIn)
+                    If Not (sIn Is Nothing) Then Call ChambersRow1(sIn)
                     sIn = objReader.ReadLine
-                    Call ChambersRow2(sIn)
+                    If Not (sIn Is Nothing) Then Call ChambersRow2(sIn)
                 'get row adjustment
                 ElseIf sIn.Contains("Row Adjustment") Then
                     RowAdjustmentLine(sIn)
@@ -109,7 +111,9 @@ Public Class clsHydrocadReader
 
                 sIn = objReader.ReadLine
             Loop
+            Finally
             objReader.Close()
+            End Try
         End If
     End Sub
 
@@ -126,13 +130,14 @@ Public Class clsHydrocadReader
         End If
     End Sub
     ''' <summary>
-    ''' The unit system is decided from the line ending: "cf" gives imperial and "m³" gives metric.
+    ''' The unit system is decided from the line ending, trailing whitespace aside: "cf" gives
+    ''' imperial and "m³" gives metric.
     ''' Any other ending keeps the current value, which defaults to imperial.
     ''' </summary>
     Sub ChamberLengthLine(ByVal sline As String)
-        If sline.EndsWith("cf") Then
+        If sline.TrimEnd.EndsWith("cf") Then
             Me.MetricOrImperial = "imperial"
-        ElseIf sline.EndsWith("m³") Or sline.EndsWith("m³") Then
+        ElseIf sline.TrimEnd.EndsWith("m³") Or sline.TrimEnd.EndsWith("m³") Then
             Me.MetricOrImperial = "metric"
         End If
         Dim reg As Regex
@@ -146,7 +151,7 @@ Public Class clsHydrocadReader
         ' Group 3 is the text between the last "x " and the length unit, so "... x 7.12'L" gives
         ' 7.12. Groups 1 and 2 are not stored.
         If m.Success Then
-            Me.ChamberLength = Decimal.Parse(m.Groups(3).Value)
+            Me.ChamberLength = Decimal.Parse(m.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     Sub OverallSizeLine(ByVal sline As String)
@@ -162,7 +167,7 @@ Public Class clsHydrocadReader
         ' line follows. A later C-C Row Spacing line overwrites it. Width is in mm for metric and
         ' in inches for imperial.
         If m.Success Then
-            Me.ChamberWidth = Decimal.Parse(m.Groups(1).Value)
+            Me.ChamberWidth = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             Me.ChamberSpacingCenterToCenterSpacing = Me.ChamberWidth
         End If
     End Sub
@@ -176,7 +181,7 @@ Public Class clsHydrocadReader
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
-            Me.ChamberSpacingCenterToCenterSpacing = Decimal.Parse(m.Groups(1).Value)
+            Me.ChamberSpacingCenterToCenterSpacing = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     Sub RowLengthAdjustment(ByVal sline As String)
@@ -189,23 +194,24 @@ Public Class clsHydrocadReader
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
-            Me.ChamberLengthAdjustment = Decimal.Parse(m.Groups(1).Value)
+            Me.ChamberLengthAdjustment = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     Sub ChambersRow0(ByVal sline As String)
         ' The chamber count is everything before "Chambers/Row", so the line must begin with that
         ' integer. Integer.Parse accepts the surrounding whitespace that the greedy group keeps.
-        Dim reg As New Regex("(.*)\s*Chambers/Row.*\s.(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", RegexOptions.IgnoreCase)
+        ' The End Stone value may follow its "+" directly, as in "+1.00'", or after a space.
+        Dim reg As New Regex("(.*)\s*Chambers/Row.*\s\+?(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", RegexOptions.IgnoreCase)
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
             'Chambers/Row, EndStone, BedLength
             Me.MaxColumns = Integer.Parse(m.Groups(1).Value)
-            Me.EndStone = Decimal.Parse(m.Groups(2).Value)
+            Me.EndStone = Decimal.Parse(m.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
             ' Unit groups hold whatever text sits between the number and the next label, so they
             ' may include quote marks or spaces.
             Me.EndStoneUnits = m.Groups(3).Value
-            Me.BedLength = Decimal.Parse(m.Groups(4).Value)
+            Me.BedLength = Decimal.Parse(m.Groups(4).Value, Globalization.CultureInfo.InvariantCulture)
             Me.BedLengthUnits = m.Groups(5).Value
         End If
     End Sub
@@ -215,9 +221,9 @@ Public Class clsHydrocadReader
         m = reg.Match(sline)
         If m.Success Then
             Me.MaxRows = Integer.Parse(m.Groups(1).Value)
-            Me.SideStone = Decimal.Parse(m.Groups(2).Value)
+            Me.SideStone = Decimal.Parse(m.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
             Me.SideStoneUnits = m.Groups(3).Value
-            Me.MaxBedWidth = Decimal.Parse(m.Groups(4).Value)
+            Me.MaxBedWidth = Decimal.Parse(m.Groups(4).Value, Globalization.CultureInfo.InvariantCulture)
             Me.MaxBedWidthUnits = m.Groups(5).Value
         End If
     End Sub
@@ -228,24 +234,24 @@ Public Class clsHydrocadReader
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
-            Me.StoneDepthBelow = Decimal.Parse(m.Groups(1).Value)
+            Me.StoneDepthBelow = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             Me.StoneDepthBelowUnits = m.Groups(2).Value
-            Me.ChamberHeight = Decimal.Parse(m.Groups(3).Value)
+            Me.ChamberHeight = Decimal.Parse(m.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
             Me.ChamberHeightUnits = m.Groups(4).Value
-            Me.StoneDepthAbove = Decimal.Parse(m.Groups(5).Value)
+            Me.StoneDepthAbove = Decimal.Parse(m.Groups(5).Value, Globalization.CultureInfo.InvariantCulture)
             Me.StoneDepthAboveUnits = m.Groups(6).Value
-            Me.FieldHeight = Decimal.Parse(m.Groups(7).Value)
+            Me.FieldHeight = Decimal.Parse(m.Groups(7).Value, Globalization.CultureInfo.InvariantCulture)
             Me.FieldHeightUnits = m.Groups(8).Value
         End If
     End Sub
     Sub RowAdjustmentLine(ByVal sline As String)
         ' This label comes from the Row Adjustment line, but the value stored is the chamber
-        ' storage volume printed on it.
-        Dim reg As New Regex("=\s*([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)Chamber Storage", RegexOptions.IgnoreCase)
+        ' storage volume printed on it, the total after the last "=".
+        Dim reg As New Regex(".*=\s*([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)Chamber Storage", RegexOptions.IgnoreCase)
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
-            Me.VolumeofChamberStorage = Decimal.Parse(m.Groups(1).Value)
+            Me.VolumeofChamberStorage = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             Me.VolumeofChamberStorageUnits = m.Groups(2).Value
         End If
 
@@ -258,12 +264,12 @@ Public Class clsHydrocadReader
         Dim m As Match
         m = reg.Match(sline)
         If m.Success Then
-            Me.VolumeOfField = Decimal.Parse(m.Groups(1).Value)
+            Me.VolumeOfField = Decimal.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             Me.VolumeOfFieldUnits = m.Groups(2).Value
-            Me.VolumeOfStone = Decimal.Parse(m.Groups(3).Value)
+            Me.VolumeOfStone = Decimal.Parse(m.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
             Me.VolumeofStoneUnits = m.Groups(4).Value
-            Me.StonePorosity = Decimal.Parse(m.Groups(5).Value)
-            Me.VolumeofStoneStorage = Decimal.Parse(m.Groups(6).Value)
+            Me.StonePorosity = Decimal.Parse(m.Groups(5).Value, Globalization.CultureInfo.InvariantCulture)
+            Me.VolumeofStoneStorage = Decimal.Parse(m.Groups(6).Value, Globalization.CultureInfo.InvariantCulture)
             Me.VolumeofStoneStorageUnits = m.Groups(7).Value
         End If
 
@@ -276,7 +282,7 @@ Public Class clsHydrocadReader
             ' Commas are removed so that a grouped total such as "1,234.5" parses as 1234.5.
             Dim sTotal As String = m.Groups(1).Value
             sTotal = sTotal.Replace(",", "")
-            Me.TotalStorage = Decimal.Parse(sTotal)
+            Me.TotalStorage = Decimal.Parse(sTotal, Globalization.CultureInfo.InvariantCulture)
             Me.TotalStorageUnits = m.Groups(2).Value
         End If
     End Sub

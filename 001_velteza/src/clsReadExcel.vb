@@ -63,6 +63,8 @@ Public Class clsReadExcel
 
                 MsgBox("ERROR: Excel Workbook could not be opened")
 
+                ExcelApplication.Quit()
+
                 ' Leaving here keeps ExcelSheets and ExcelWorkSheet as Nothing.
                 Exit Sub
 
@@ -83,6 +85,8 @@ Public Class clsReadExcel
                 Catch ex As Exception
 
                     MsgBox("ERROR: could not get excel worksheets collection")
+
+                    ExcelApplication.Quit()
 
                     Exit Sub
 
@@ -171,10 +175,10 @@ Public Class clsReadExcel
                     ' Only the first N characters of the table name are compared, N being the
                     ' selected name's length, so a table entry that starts with the selection
                     ' matches: selection "AB-1" matches table entry "AB-1 HD", which is cut to
-                    ' "AB-1".
-                    ModelStr = ModelStr.Substring(0, Min(SelectedModelName.Length, ModelStr.Length))
+                    ' "AB-1". A blank table row or a blank selection matches nothing.
+                    ModelStr = VB.Left(ModelStr, Len(SelectedModelName))
 
-                    If ModelStr = SelectedModelName Then
+                    If String.Equals(ModelStr, SelectedModelName) Then
 
                         ' Pushing Idx past NumberofModels ends the For loop after the first match,
                         ' so later rows cannot overwrite the result.
@@ -434,7 +438,7 @@ Public Class clsReadExcel
             Dim TempDbl As Double = ExcelWorkSheet.Range(CellName).Value
             ' This local hides the class field; the unit comes from the width's own unit cell, not
             ' from the sheet-wide units cell.
-            Dim UnitOfMeasure As String = ExcelWorkSheet.Range(CellName2).Value
+            Dim UnitOfMeasure As String = ExcelWorkSheet.Range(CellName2).Value & ""
 
             ' ToLower makes the unit match case-insensitive, so "MM" and "Inches" are converted
             ' too.
@@ -1065,6 +1069,8 @@ Public Class clsReadExcel
 
 
         NAR(ExcelWorkSheet)
+        NAR(DataWorkSheet)
+        NAR(ExcelSheets)
 
         ' False discards every value written through the setters; the workbook file on disk is
         ' never changed by this class.
@@ -1080,6 +1086,7 @@ Public Class clsReadExcel
         NAR(ExcelApplication)
 
         System.GC.Collect()
+        System.GC.WaitForPendingFinalizers()
 
     End Sub
 

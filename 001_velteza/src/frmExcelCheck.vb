@@ -24,11 +24,13 @@ Public Class frmExcelCheck
         frm_Open_Excel_File.ShowDialog()
         ' Closing the picker with the window close box also leaves ReturnValue at "CANCEL".
         If frm_Open_Excel_File.ReturnValue = "CANCEL" Then
+            frm_Open_Excel_File.Dispose()
             Exit Sub
         End If
         tmp_Excel_File = frm_Open_Excel_File.txtExcelFile.Text
         ' An empty or missing path ends the test without logging anything.
         If System.IO.File.Exists(tmp_Excel_File) = False Then
+            frm_Open_Excel_File.Dispose()
             Exit Sub
         End If
         frm_Open_Excel_File.Dispose()

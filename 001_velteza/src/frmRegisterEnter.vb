@@ -142,6 +142,7 @@ Public Class frmRegisterEnter
 
         Dim frm As New frmRegisterEmail
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 

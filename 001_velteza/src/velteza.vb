@@ -34,27 +34,27 @@ Public Class velteza
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(form)
         ' A cancelled dialog or a path that does not exist returns 0 and leaves ExcelSettings
         ' unchanged.
-        If form.ReturnValue = "CANCEL" Then Return 0
+        If form.ReturnValue = "CANCEL" Then form.Dispose() : Return 0
         Dim path As String = form.txtExcelFile.Text
-        If Not File.Exists(path) Then Return 0
+        If Not File.Exists(path) Then form.Dispose() : Return 0
         form.Dispose()
         form.Close()
 
         ' This replaces any earlier workbook reference without closing it first.
         ExcelSettings = New clsReadExcel(path)
         ExcelSettings.CheckValidity()
-        ' Returns 1 only when CheckValidity accepts the workbook. Otherwise it returns 0, and
-        ' ExcelSettings still refers to the rejected workbook.
-        If Not ExcelSettings.IsValid Then Return 0
+        ' Returns 1 only when CheckValidity accepts the workbook. Otherwise the rejected workbook
+        ' is closed, as on the HydroCAD path, and it returns 0.
+        If Not ExcelSettings.IsValid Then ExcelSettings.CloseExcel() : Return 0
         Return 1
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("Velvilix_net_About")> _
     Sub Velvilix_net_About(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer)
         Dim i As Integer
         Dim total As Integer
-        ' total is the last valid index, so an empty buffer gives -1 and the loop below is
-        ' skipped.
-        total = args.AsArray.Length - 1
+        ' total is the last valid index, so an empty buffer, or none when LISP passes no
+        ' arguments, gives -1 and the loop below is skipped.
+        total = If(args Is Nothing, -1, args.AsArray.Length - 1)
         i = 0
         ' Items are added as label/value pairs, registration first. frmAbout receives them in this
         ' order, followed by any string arguments.
@@ -86,6 +86,7 @@ Public Class velteza
         Dim form As New frmAbout
         form.Info(r)
         form.ShowDialog()
+        form.Dispose()
 
     End Sub
     <Autodesk.AutoCAD.Runtime.LispFunction("testemail")> _

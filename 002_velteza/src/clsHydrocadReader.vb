@@ -71,6 +71,7 @@ Public Class clsHydrocadReader
         frm.ShowDialog()
 
         If frm.ReturnValue <> "OK" Then
+            frm.Dispose()
             Exit Sub
         End If
 
@@ -84,6 +85,7 @@ Public Class clsHydrocadReader
             Dim InputFile As IO.StreamReader = IO.File.OpenText(sFile)
 
             Dim sLine As String = InputFile.ReadLine()
+            Try
             While sLine IsNot Nothing
                 ' Each line goes to the first keyword it contains. A line that matches none is
                 ' skipped.
@@ -105,9 +107,9 @@ Public Class clsHydrocadReader
                     ' and the base/height line, so they never go through the keyword checks below.
                     ChambersRow0(sLine)
                     sLine = InputFile.ReadLine()
-                    ChambersRow1(sLine)
+                    If sLine IsNot Nothing Then ChambersRow1(sLine)
                     sLine = InputFile.ReadLine()
-                    ChambersRow2(sLine)
+                    If sLine IsNot Nothing Then ChambersRow2(sLine)
                 ElseIf sLine.Contains("Row Adjustment") Then
                     RowAdjustmentLine(sLine)
                 ElseIf sLine.Contains("Voids") Then
@@ -119,8 +121,9 @@ Public Class clsHydrocadReader
                 'Read the next line from the file...
                 sLine = InputFile.ReadLine()
             End While
-
+            Finally
             InputFile.Close()
+            End Try
         End If
     End Sub
     Public Sub ChamberModelLine(ByVal sline As String)
@@ -137,11 +140,11 @@ Public Class clsHydrocadReader
 
     End Sub
     Public Sub ChamberLengthLine(ByVal sline As String)
-        ' The unit is chosen only by how the line ends. Any other ending keeps the previous value,
-        ' which starts as "imperial".
-        If sline.EndsWith("cf") Then
+        ' The unit is chosen only by how the line ends, trailing whitespace aside. Any other ending
+        ' keeps the previous value, which starts as "imperial".
+        If sline.TrimEnd.EndsWith("cf") Then
             MetricOrImperial = "imperial"
-        ElseIf sline.EndsWith("m³") Or sline.EndsWith("m�") Then
+        ElseIf sline.TrimEnd.EndsWith("m³") Or sline.TrimEnd.EndsWith("m�") Then
             MetricOrImperial = "metric"
         End If
 
@@ -157,7 +160,7 @@ Public Class clsHydrocadReader
 
         Dim match1 As System.Text.RegularExpressions.Match = pattern1.Match(sline)
         If match1.Success Then
-            ChamberLength = Decimal.Parse(match1.Groups(3).Value)
+            ChamberLength = Decimal.Parse(match1.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     Public Sub OverallSizeLine(ByVal sline As String)
@@ -173,7 +176,7 @@ Public Class clsHydrocadReader
         End If
         Dim match2 As System.Text.RegularExpressions.Match = pattern2.Match(sline)
         If match2.Success Then
-            ChamberWidth = Decimal.Parse(match2.Groups(1).Value)
+            ChamberWidth = Decimal.Parse(match2.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             ' The spacing starts as the chamber width, and a later C-C Row Spacing line replaces
             ' it.
             ChamberSpacingCenterToCenterSpacing = ChamberWidth
@@ -190,7 +193,7 @@ Public Class clsHydrocadReader
         Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
             ' Imperial spacing is read in inches, metric spacing in mm.
-            ChamberSpacingCenterToCenterSpacing = Decimal.Parse(match.Groups(1).Value)
+            ChamberSpacingCenterToCenterSpacing = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     ''' <summary>
@@ -209,7 +212,7 @@ Public Class clsHydrocadReader
 
         Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
-            ChamberLengthAdjustment = Decimal.Parse(match.Groups(1).Value)
+            ChamberLengthAdjustment = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     ''' <summary>
@@ -218,13 +221,13 @@ Public Class clsHydrocadReader
     ''' </summary>
     Public Sub ChambersRow0(ByVal sline As String)
         '4 Chambers/Row + 0.67' End Stone = 37' Base Length 
-        Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(.*)\s*Chambers/Row.*\s.(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(.*)\s*Chambers/Row.*\s\+?(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
         If match.Success Then
             MaxColumns = Int32.Parse(match.Groups(1).Value)
-            EndStone = Decimal.Parse(match.Groups(2).Value)
+            EndStone = Decimal.Parse(match.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
             EndStoneUnits = match.Groups(3).Value
-            BedLength = Decimal.Parse(match.Groups(4).Value)
+            BedLength = Decimal.Parse(match.Groups(4).Value, Globalization.CultureInfo.InvariantCulture)
             BedLengthUnits = match.Groups(5).Value
         End If
     End Sub
@@ -238,9 +241,9 @@ Public Class clsHydrocadReader
         Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
         If match.Success Then
             MaxRows = Int32.Parse(match.Groups(1).Value)
-            SideStone = Decimal.Parse(match.Groups(2).Value)
+            SideStone = Decimal.Parse(match.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
             SideStoneUnits = match.Groups(3).Value
-            MaxBedWidth = Decimal.Parse(match.Groups(4).Value)
+            MaxBedWidth = Decimal.Parse(match.Groups(4).Value, Globalization.CultureInfo.InvariantCulture)
             MaxBedWidthUnits = match.Groups(5).Value
         End If
     End Sub
@@ -249,23 +252,23 @@ Public Class clsHydrocadReader
         Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(\d+\.?\d+)\s?(.*) Base.*\s(\d+\.?\d+)\s?(.*) Chamber Height.*\s(\d+\.?\d+)\s?(.*) Cover.*\s(\d+\.?\d+)\s?(.*) Field Height", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
         If match.Success Then
-            StoneDepthBelow = Decimal.Parse(match.Groups(1).Value)
+            StoneDepthBelow = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             StoneDepthBelowUnits = match.Groups(2).Value
-            ChamberHeight = Decimal.Parse(match.Groups(3).Value)
+            ChamberHeight = Decimal.Parse(match.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
             ChamberHeightUnits = match.Groups(4).Value
-            StoneDepthAbove = Decimal.Parse(match.Groups(5).Value)
+            StoneDepthAbove = Decimal.Parse(match.Groups(5).Value, Globalization.CultureInfo.InvariantCulture)
             StoneDepthAboveUnits = match.Groups(6).Value
-            FieldHeight = Decimal.Parse(match.Groups(7).Value)
+            FieldHeight = Decimal.Parse(match.Groups(7).Value, Globalization.CultureInfo.InvariantCulture)
             FieldHeightUnits = match.Groups(8).Value
         End If
     End Sub
 
     Public Sub RowAdjustmentLine(ByVal sline As String)
         '=  1.350 + 0.356 = 1.706 Chamber Storage 
-        Dim pattern As New System.Text.RegularExpressions.Regex("=\s*([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)Chamber Storage", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim pattern As New System.Text.RegularExpressions.Regex(".*=\s*([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)Chamber Storage", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
-            VolumeofChamberStorage = Decimal.Parse(match.Groups(1).Value)
+            VolumeofChamberStorage = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             VolumeofChamberStorageUnits = match.Groups(2).Value
         End If
 
@@ -275,12 +278,12 @@ Public Class clsHydrocadReader
         Dim pattern As New System.Text.RegularExpressions.Regex("([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)\sField.*=\s*([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*)Stone.*x\s?(\d+\.?\d+)% Voids.*=\s?([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s(.*) Stone Storage", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
-            VolumeOfField = Decimal.Parse(match.Groups(1).Value)
+            VolumeOfField = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             VolumeOfFieldUnits = match.Groups(2).Value
-            VolumeOfStone = Decimal.Parse(match.Groups(3).Value)
+            VolumeOfStone = Decimal.Parse(match.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
             VolumeofStoneUnits = match.Groups(4).Value
-            StonePorosity = Decimal.Parse(match.Groups(5).Value)
-            VolumeofStoneStorage = Decimal.Parse(match.Groups(6).Value)
+            StonePorosity = Decimal.Parse(match.Groups(5).Value, Globalization.CultureInfo.InvariantCulture)
+            VolumeofStoneStorage = Decimal.Parse(match.Groups(6).Value, Globalization.CultureInfo.InvariantCulture)
             VolumeofStoneStorageUnits = match.Groups(7).Value
         End If
 
@@ -293,7 +296,7 @@ Public Class clsHydrocadReader
             Dim value As String = match.Groups(1).Value
             ' Commas are removed before parsing, so "1,234.5" becomes 1234.5.
             value = value.Replace(",", "")
-            TotalStorage = Decimal.Parse(value)
+            TotalStorage = Decimal.Parse(value, Globalization.CultureInfo.InvariantCulture)
             TotalStorageUnits = match.Groups(2).Value
         End If
     End Sub

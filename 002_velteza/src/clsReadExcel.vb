@@ -42,6 +42,7 @@ Public Class clsReadExcel
             ExcelWorkBook = ExcelApplication.Workbooks.Open(ExcelFile, 0, True, 5, System.Reflection.Missing.Value, System.Reflection.Missing.Value, False, System.Reflection.Missing.Value, System.Reflection.Missing.Value, True, False, System.Reflection.Missing.Value, False)
         Catch ex As Exception
             MsgBox("ERROR: Excel Workbook could not be opened")
+            ExcelApplication.Quit()
             Exit Sub
         End Try
         If ExcelWorkBook Is Nothing Then
@@ -53,6 +54,7 @@ Public Class clsReadExcel
             ExcelSheets = ExcelWorkBook.Sheets
         Catch ex As Exception
             MsgBox("ERROR: could not get excel worksheets collection")
+            ExcelApplication.Quit()
             Exit Sub
         End Try
         Try
@@ -102,10 +104,11 @@ Public Class clsReadExcel
             ' Prefix match: the data-table name is cut to the length of the selected name. A
             ' 4-character selection therefore matches any data name that starts with those 4
             ' characters, and the first such row wins. A data name shorter than the selection is
-            ' kept whole and must equal it exactly.
-            model_name = model_name.Substring(0, Math.Min(SelectedModelName.Length, model_name.Length))
+            ' kept whole and must equal it exactly. A blank data name or a blank selection matches
+            ' nothing.
+            model_name = Left(model_name, Len(SelectedModelName))
 
-            If model_name = SelectedModelName Then
+            If String.Equals(model_name, SelectedModelName) Then
                 IsValid = True
                 ' Pushing i past the bound ends the For loop once Next increments it, so only the
                 ' first match is used.
@@ -215,7 +218,7 @@ Public Class clsReadExcel
             Dim uom_cell_name = INISettings.ChamberWidthUnitOfMeasureCell
             Dim value As Double = ExcelWorkSheet.Range(cell_name).value
             Dim return_value As Double
-            Dim uom As String = ExcelWorkSheet.Range(uom_cell_name).value
+            Dim uom As String = ExcelWorkSheet.Range(uom_cell_name).value & ""
             If uom.ToLower() = "mm" Then
                 return_value = value / 1000.0
             Else
@@ -516,12 +519,14 @@ Public Class clsReadExcel
 
     End Function
     ''' <summary>
-    ''' The workbook closes without saving. GC.Collect lets the runtime free COM wrappers that are
-    ''' not released here, such as DataWorkSheet, ExcelSheets and the Range objects, so that the
+    ''' The workbook closes without saving. GC.Collect and the wait for finalizers let the runtime
+    ''' free the COM wrappers that are not released here, such as the Range objects, so that the
     ''' Excel process can exit.
     ''' </summary>
     Public Sub CloseExcel()
         NAR(ExcelWorkSheet)
+        NAR(DataWorkSheet)
+        NAR(ExcelSheets)
         ExcelWorkBook.Close(False)
         NAR(ExcelWorkBook)
         ExcelApplication.Workbooks.Close()
@@ -529,6 +534,7 @@ Public Class clsReadExcel
         ExcelApplication.Quit()
         NAR(ExcelApplication)
         GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
     ''' <summary>
     ''' Comes from the INI settings, not from the workbook. TextDimHeight works the same way.

@@ -18,10 +18,10 @@ Public Class frmExcelCheck
         Dim frmTemp As New frmOpenExcelFile()
         frmTemp.ShowDialog()
 
-        If (frmTemp.ReturnValue = "CANCEL") Then Exit Sub
+        If (frmTemp.ReturnValue = "CANCEL") Then frmTemp.Dispose() : Exit Sub
         Dim strExcelFile As String = frmTemp.txtExcelFile.Text
 
-        If (File.Exists(strExcelFile) = False) Then Exit Sub
+        If (File.Exists(strExcelFile) = False) Then frmTemp.Dispose() : Exit Sub
 
         frmTemp.Dispose()
         frmTemp.Close()

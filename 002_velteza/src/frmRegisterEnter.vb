@@ -154,6 +154,7 @@ Public Class frmRegisterEnter
 
         Dim frmTemp As New frmRegisterEmail
         frmTemp.ShowDialog()
+        frmTemp.Dispose()
 
     End Sub
 

@@ -51,6 +51,7 @@ Public Class velteza
         ' ShowModalDialog shows the form modally with the AutoCAD window as its owner.
         Application.ShowModalDialog(ExcelFileForm)
         If ExcelFileForm.ReturnValue = "CANCEL" Then
+            ExcelFileForm.Dispose()
             successReadValue = 0
             Return successReadValue
         End If
@@ -58,7 +59,7 @@ Public Class velteza
         Dim sFileName As String = ExcelFileForm.txtExcelFile.Text
         If IO.File.Exists(sFileName) = False Then
             'file does not exist
-
+            ExcelFileForm.Dispose()
             successReadValue = 0
             Return successReadValue
         End If
@@ -71,6 +72,8 @@ Public Class velteza
         ' CheckValidity has to run before IsValid is read.
         ExcelSettings.CheckValidity()
         If ExcelSettings.IsValid = False Then
+            ' The rejected workbook is closed, as on the HydroCAD path.
+            ExcelSettings.CloseExcel()
             successReadValue = 0
             Return successReadValue
         End If
@@ -81,7 +84,8 @@ Public Class velteza
     <LispFunction("Velvilix_net_About")>
     Public Sub Velvilix_net_About(args As ResultBuffer)
 
-        Dim n As Integer = args.AsArray.Length - 1
+        ' LISP passes no buffer when the function is called without arguments.
+        Dim n As Integer = If(args Is Nothing, -1, args.AsArray.Length - 1)
         Dim i As Integer = 0
         ' Captions and values are added in pairs, and the unregistered branch adds an empty second
         ' entry to keep that layout. Text arguments from the caller are appended after them, and
@@ -114,6 +118,7 @@ Public Class velteza
         Dim AboutForm As New frmAbout
         AboutForm.Info(strAbout)
         AboutForm.ShowDialog()
+        AboutForm.Dispose()
 
     End Sub
     <LispFunction("testemail")>

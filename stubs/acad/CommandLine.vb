@@ -73,8 +73,9 @@ Module CommandLine
         Next
     End Sub
 
-    ''' <summary>The call's arguments as LISP hands them on: strings, integers, reals, nil, T and lists.</summary>
+    ''' <summary>The call's arguments as LISP hands them on: strings, integers, reals, nil, T and lists; no arguments give Nothing.</summary>
     Private Function Arguments(tokens As IEnumerable(Of String)) As ResultBuffer
+        If Not tokens.Any() Then Return Nothing
         Dim args As New ResultBuffer
         For Each token In tokens
             Dim number As Double
