@@ -40,7 +40,7 @@ Module RegistryFunctions
       ByVal ValueName As String) As Integer
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         ' Find Registry Key Root Location & Assign Key Root to RegKey Variable
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -72,6 +72,7 @@ Module RegistryFunctions
             ' CInt cannot convert. Callers cannot tell these apart from a stored 0.
             Return 0
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Function
 
@@ -104,8 +105,8 @@ Module RegistryFunctions
             result = 0
         End Try
 
-        'check HKEY_LOCAL_MACHINE
-        If result = 0 Then
+        'check HKEY_LOCAL_MACHINE, unless HKEY_CURRENT_USER holds the value, 0 included
+        If result = 0 AndAlso Not DoesHKEYLoclUserSettingExist(strRegKeyPath, ValueName) Then
             Try
                 RegKey = Microsoft.Win32.Registry.LocalMachine
                 returnValue = RegKey.OpenSubKey(strRegKeyPath)
@@ -119,7 +120,7 @@ Module RegistryFunctions
             End Try
         End If
 
-        ' 0 means neither hive held a non-zero value that CInt could convert.
+        ' 0 means HKCU holds 0, or neither hive held a value that CInt could convert.
         Return result
     End Function
 
@@ -139,7 +140,7 @@ Module RegistryFunctions
       ByVal ValueName As String) As String
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         ' Find Registry Key Root Location & Assign Key Root to RegKey Variable
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -170,6 +171,7 @@ Module RegistryFunctions
             ' throws.
             Return Nothing
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Function
 
@@ -249,7 +251,7 @@ Module RegistryFunctions
       ByRef varRegData As String)
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
         Dim succeeded As Boolean
 
         ' Find Registry Key Root Location & Assign Key Root to RegKey Variable
@@ -290,6 +292,7 @@ Module RegistryFunctions
             succeeded = False
             Exit Sub
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Sub
 
@@ -308,7 +311,7 @@ Module RegistryFunctions
 
         ' Declare New Registry Variable
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         ' Assign Local Machine Key Root to RegKey variable
         RegKey = Microsoft.Win32.Registry.LocalMachine
@@ -371,6 +374,7 @@ Module RegistryFunctions
             End Try
             Exit Sub
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Sub
 
@@ -390,7 +394,7 @@ Module RegistryFunctions
         ByRef varRegData As Integer)
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
         Dim succeeded As Boolean
 
         ' Find Registry Key Root Location & Assign Key Root to RegKey Variable
@@ -425,10 +429,12 @@ Module RegistryFunctions
             End If
             Exit Sub
         Catch ex As Exception
-            ' Unlike the string writer, failures here produce no message.
+            ' As in the string writer, the message box is the only report of a failure.
+            MsgBox(strRootKey & vbCrLf & ex.Message)
             succeeded = False
             Exit Sub
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Sub
 
@@ -445,7 +451,7 @@ Module RegistryFunctions
         ByRef varRegData As Integer)
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         ' Assign Local Machine Key Root to RegKey variable
         RegKey = Microsoft.Win32.Registry.LocalMachine
@@ -497,10 +503,12 @@ Module RegistryFunctions
                     returnValue.SetValue(strRegSubKey, varRegData, Microsoft.Win32.RegistryValueKind.DWord)
                 End If
             Catch ex2 As Exception
+                MsgBox("HKEY_CURRENT_USER" & vbCrLf & ex2.Message)
             End Try
-            ' A failure in HKLM and in HKCU alike leaves no trace for the caller.
+            ' When the HKCU fallback fails as well, a message box shows it, as in the string version.
             Exit Sub
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Sub
 
@@ -550,7 +558,7 @@ Module RegistryFunctions
     ByVal strRegSubKey As String)
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         ' Find Registry Key Root Location & Assign Key Root to RegKey Variable
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -585,6 +593,7 @@ Module RegistryFunctions
             MsgBox(strRootKey & vbCrLf & ex.Message)
             Exit Sub
         Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
 
     End Sub
@@ -701,11 +710,17 @@ Module RegistryFunctions
                     Case 6
                         If os.Version.Minor = 0 Then
                             version = "Windows Vista"
-                        Else
-                            ' Every 6.x minor other than 0 is reported as Windows 7, so 6.1, 6.2
-                            ' and 6.3 all give this text.
+                        ElseIf os.Version.Minor = 1 Then
                             version = "Windows 7"
+                        ElseIf os.Version.Minor = 2 Then
+                            version = "Windows 8"
+                        Else
+                            version = "Windows 8.1"
                         End If
+                        Exit Select
+
+                    Case 10
+                        version = "Windows 10"
                         Exit Select
                 
                 End Select

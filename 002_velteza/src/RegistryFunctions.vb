@@ -32,7 +32,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Function Get_RegistryInteger(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal ValueName As String) As Integer
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
 
@@ -68,7 +68,7 @@ Module RegistryFunctions
         Catch ex As Exception
             Get_RegistryInteger = 0
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
     End Function
 
@@ -99,9 +99,9 @@ Module RegistryFunctions
             TryGetRegistryInteger = 0
         End Try
 
-        ' A stored 0 cannot be told apart from a missing value or a read error. An HKCU value of 0
-        ' therefore always falls through to HKLM.
-        If TryGetRegistryInteger = 0 Then
+        ' A 0 read from HKCU falls through to HKLM only when HKCU holds no such value, so a stored
+        ' per-user 0 is kept.
+        If TryGetRegistryInteger = 0 AndAlso Not DoesHKEYLoclUserSettingExist(strRegKeyPath, ValueName) Then
             Try
                 rootKey = Registry.LocalMachine
                 regSubKey = rootKey.OpenSubKey(strRegKeyPath)
@@ -126,7 +126,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Function Get_RegistryString(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal ValueName As String) As String
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
 
@@ -158,7 +158,7 @@ Module RegistryFunctions
         Catch ex As Exception
             Get_RegistryString = Nothing
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
     End Function
 
@@ -171,7 +171,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Function TryGetRegistryString(ByVal strRegKeyPath As String, ByVal ValueName As String) As String
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
 
@@ -188,7 +188,7 @@ Module RegistryFunctions
         Catch ex As Exception
             TryGetRegistryString = Nothing
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
         ' In Visual Basic, comparing a string to Nothing with = is also true for an empty string.
@@ -207,7 +207,7 @@ Module RegistryFunctions
             Catch ex As Exception
                 TryGetRegistryString = Nothing
             Finally
-
+                If Not regSubKey Is Nothing Then regSubKey.Close()
             End Try
         End If
 
@@ -224,7 +224,7 @@ Module RegistryFunctions
     Public Sub Write_RegistryString(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal strRegSubKey As String, ByRef varRegData As String)
         Dim blnSuccess As Boolean
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -258,12 +258,11 @@ Module RegistryFunctions
             End If
 
         Catch ex As Exception
-            ' This writer reports failures in a message box. Write_RegistryInteger returns without
-            ' one.
+            ' This writer reports failures in a message box, as Write_RegistryInteger does.
             MsgBox(strRootKey & ControlChars.NewLine & ex.Message)
             blnSuccess = False
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
 
@@ -271,7 +270,7 @@ Module RegistryFunctions
 
     Public Sub TryWriteRegistryString(ByVal strRegKeyPath As String, ByVal strRegSubKey As String, ByRef varRegData As String)
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
         rootKey = Registry.LocalMachine
@@ -314,13 +313,12 @@ Module RegistryFunctions
                 End If
 
             Catch exR As Exception
-                ' Unlike TryWriteRegistryInteger, a failure in the HKCU fallback is shown to the
-                ' user.
+                ' As in TryWriteRegistryInteger, a failure in the HKCU fallback is shown to the user.
                 MsgBox("HKEY_CURRENT_USER" & ControlChars.NewLine & exR.Message)
             End Try
 
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Sub
@@ -336,7 +334,7 @@ Module RegistryFunctions
     Public Sub Write_RegistryInteger(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal strRegSubKey As String, ByRef varRegData As Integer)
         Dim blnSuccess As Boolean
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -369,9 +367,10 @@ Module RegistryFunctions
             End If
 
         Catch ex As Exception
+            MsgBox(strRootKey & ControlChars.NewLine & ex.Message)
             blnSuccess = False
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Sub
@@ -387,7 +386,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Sub TryWriteRegistryInteger(ByVal strRegKeyPath As String, ByVal strRegSubKey As String, ByRef varRegData As Integer)
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
         rootKey = Registry.LocalMachine
@@ -412,8 +411,7 @@ Module RegistryFunctions
 
         Catch ex As Exception
 
-            ' Errors in the HKCU fallback are ignored here, so the caller gets no sign that
-            ' nothing was written.
+            ' Errors in the HKCU fallback are shown in a message box, as in the string version.
             Try
                 rootKey = Registry.CurrentUser
                 regSubKey = rootKey.OpenSubKey(strRegKeyPath, True)
@@ -427,9 +425,10 @@ Module RegistryFunctions
                 End If
 
             Catch exR As Exception
+                MsgBox("HKEY_CURRENT_USER" & ControlChars.NewLine & exR.Message)
             End Try
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Sub
@@ -444,7 +443,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Function DoesHKEYLoclUserSettingExist(ByVal strRegKeyPath As String, ByVal strRegSubKey As String) As Boolean
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
         Dim strSetting As String
         rootKey = Nothing
 
@@ -462,6 +461,8 @@ Module RegistryFunctions
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Function
@@ -476,7 +477,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Sub Delete_RegistryValue(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal strRegSubKey As String)
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
         If strRootKey.ToUpper = "HKEY_LOCAL_MACHINE" Then
@@ -504,7 +505,7 @@ Module RegistryFunctions
         Catch ex As Exception
             MsgBox(strRootKey & ControlChars.NewLine & ex.Message)
         Finally
-
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Sub
@@ -551,9 +552,9 @@ Module RegistryFunctions
     Public Function Is64bit() As Boolean
 
         ' is this 64bit Windows platform?
-        If IntPtr.Size = 8 Then
-            ' IntPtr.Size describes the process, not the OS. A 32-bit process on 64-bit Windows
-            ' gets 4, so this returns False.
+        If Environment.Is64BitOperatingSystem Then
+            ' This describes the OS, not the process, so a 32-bit process on 64-bit Windows also
+            ' gets True.
             Return True
         Else
             Return False
@@ -605,14 +606,19 @@ Module RegistryFunctions
                             ' Every 5.x minor above 1 is reported as Windows Server 2003.
                             Version = "Windows Server 2003"
                         End If
-                    ' Every 6.x other than 6.0 is reported as "Windows 7".
                     Case 6
-                        ' Windows Vista, Windows 7
+                        ' Windows Vista, Windows 7, Windows 8, Windows 8.1
                         If osInfo.Version.Minor = 0 Then
                             Version = "Windows Vista" ' Version (6.0)
-                        Else
+                        ElseIf osInfo.Version.Minor = 1 Then
                             Version = "Windows 7" ' Version (6.1)
+                        ElseIf osInfo.Version.Minor = 2 Then
+                            Version = "Windows 8" ' Version (6.2)
+                        Else
+                            Version = "Windows 8.1" ' Version (6.3)
                         End If
+                    Case 10
+                        Version = "Windows 10"
 
                 End Select
 
