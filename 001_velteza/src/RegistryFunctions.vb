@@ -88,7 +88,7 @@ Module RegistryFunctions
       ByVal ValueName As String) As Integer
         
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
         'the registry value we want
         Dim result As Integer
 
@@ -103,6 +103,8 @@ Module RegistryFunctions
             End If
         Catch ex As Exception
             result = 0
+        Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
 
         'check HKEY_LOCAL_MACHINE, unless HKEY_CURRENT_USER holds the value, 0 included
@@ -117,6 +119,8 @@ Module RegistryFunctions
                 End If
             Catch ex As Exception
                 result = 0
+            Finally
+                If Not returnValue Is Nothing Then returnValue.Close()
             End Try
         End If
 
@@ -189,7 +193,7 @@ Module RegistryFunctions
   ByVal ValueName As String) As String
         ' Declare New Regsty Key length
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
         'the registry value we want
         Dim result As String
 
@@ -211,6 +215,8 @@ Module RegistryFunctions
 
         Catch ex As Exception
             result = Nothing
+        Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
 
         'check HKEY_LOCAL_MACHINE
@@ -229,6 +235,8 @@ Module RegistryFunctions
                 End If
             Catch ex As Exception
                 result = Nothing
+            Finally
+                If Not returnValue Is Nothing Then returnValue.Close()
             End Try
         End If
 
@@ -609,7 +617,7 @@ Module RegistryFunctions
    ByVal strRegSubKey As String)
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim returnValue As Microsoft.Win32.RegistryKey
+        Dim returnValue As Microsoft.Win32.RegistryKey = Nothing
 
         'delete from hklm
         Try
@@ -623,6 +631,8 @@ Module RegistryFunctions
             End If
         Catch ex As Exception
 
+        Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
 
         'delete from hkcu
@@ -635,6 +645,8 @@ Module RegistryFunctions
                 Call returnValue.DeleteValue(strRegSubKey, False)
             End If
         Catch ex As Exception
+        Finally
+            If Not returnValue Is Nothing Then returnValue.Close()
         End Try
     End Sub
 

@@ -83,7 +83,7 @@ Module RegistryFunctions
     ''' <remarks></remarks>
     Public Function TryGetRegistryInteger(ByVal strRegKeyPath As String, ByVal ValueName As String) As Integer
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
 
@@ -97,6 +97,8 @@ Module RegistryFunctions
             End If
         Catch ex As Exception
             TryGetRegistryInteger = 0
+        Finally
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
         ' A 0 read from HKCU falls through to HKLM only when HKCU holds no such value, so a stored
@@ -112,6 +114,8 @@ Module RegistryFunctions
                 End If
             Catch ex As Exception
                 TryGetRegistryInteger = 0
+            Finally
+                If Not regSubKey Is Nothing Then regSubKey.Close()
             End Try
         End If
     End Function
@@ -512,7 +516,7 @@ Module RegistryFunctions
 
     Public Sub TryDeleteRegistryValue(ByVal strRegKeyPath As String, ByVal strRegSubKey As String)
         Dim rootKey As RegistryKey
-        Dim regSubKey As RegistryKey
+        Dim regSubKey As RegistryKey = Nothing
 
         rootKey = Nothing
 
@@ -529,6 +533,8 @@ Module RegistryFunctions
 
         Catch ex As Exception
 
+        Finally
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
         Try
@@ -541,6 +547,8 @@ Module RegistryFunctions
 
         Catch ex As Exception
 
+        Finally
+            If Not regSubKey Is Nothing Then regSubKey.Close()
         End Try
 
     End Sub
