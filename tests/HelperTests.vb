@@ -1,4 +1,5 @@
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 ''' <summary>J12: (name value) lists; J13: settings in the registry.</summary>
 Public Class HelperTests

@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

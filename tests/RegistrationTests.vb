@@ -1,4 +1,5 @@
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 ''' <summary>The registration check (J8), the e-mail request (J9), Encrypt and Decrypt (J14), the About box (J7) and show_ribbon (J11).</summary>
 Public Class RegistrationTests

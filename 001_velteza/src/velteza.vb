@@ -74,9 +74,9 @@ Public Class velteza
         End If
 
         While i <= total
-            ' Only string arguments (5005) are appended after the registration lines. Arguments of
-            ' any other type are ignored.
-            If args.AsArray(i).TypeCode = 5005 Then
+            ' Only string arguments are appended after the registration lines. Arguments of any
+            ' other type are ignored.
+            If args.AsArray(i).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then
                 r.Add(args.AsArray(i).Value)
             End If
             i = i + 1
@@ -174,141 +174,141 @@ Public Class velteza
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_BedWidth")> _
     Function velvilix_BedWidth(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        ' 5001 marks a real number for LISP. The bed width comes back as a one-element list.
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.BedWidth))
+        ' The bed width comes back as a one-element list.
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.BedWidth))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_BedLength")> _
     Function velvilix_BedLength(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.BedLength))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.BedLength))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_StoneDepthAbove")> _
     Function velvilix_StoneDepthAbove(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.StoneDepthAbove))
-        ' Value-with-units getters return a two-element list: the number (5001) followed by its
-        ' unit text as a string (5005).
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.StoneDepthAboveUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.StoneDepthAbove))
+        ' Value-with-units getters return a two-element list: the number followed by its unit
+        ' text as a string.
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.StoneDepthAboveUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_StoneDepthBelow")> _
     Function velvilix_StoneDepthBelow(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.StoneDepthBelow))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.StoneDepthBelowUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.StoneDepthBelow))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.StoneDepthBelowUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_Units")> _
     Function velvilix_units(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        ' A string-only result (5005) with no numeric part.
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.Units))
+        ' A string-only result with no numeric part.
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.Units))
         Return buf
     End Function
 
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_AdditionalStoneBorder")> _
     Function velvilix_AdditionalStoneBorder(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.AdditionalStoneBorder))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.AdditionalStoneBorder))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_NumberOfChambersLong")> _
     Function velvilix_NumberOfChambersLong(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.NumberOfChambersLong))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.NumberOfChambersLong))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_NumberofChambersWide")> _
     Function velvilix_NumberofChambersWide(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.NumberofChambersWide))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.NumberofChambersWide))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChamberLength")> _
     Function velvilix_ChamberLength(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ChamberLength))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ChamberLength))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChamberWidth")> _
     Function velvilix_ChamberWidth(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ChamberWidth))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ChamberWidth))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChamberSpacing")> _
     Function velvilix_ChamberSpacing(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ChamberSpacing))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ChamberSpacing))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChamberLengthAdjustment")> _
     Function velvilix_ChamberLengthAdjustment(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ChamberLengthAdjustment))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ChamberLengthAdjustment))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_StorageProvided")> _
     Function velvilix_StorageProvided(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.StorageProvided))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.StorageProvidedUnitOfMeasure))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.StorageProvided))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.StorageProvidedUnitOfMeasure))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_StoneStorageProvided")> _
     Function velvilix_StoneStorageProvided(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.StoneStorageProvided))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.StoneStorageProvidedUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.StoneStorageProvided))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.StoneStorageProvidedUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChamberStorageProvided")> _
     Function velvilix_ChamberStorageProvided(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ChamberStorageProvided))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.ChamberStorageProvidedUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ChamberStorageProvided))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.ChamberStorageProvidedUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ConnectorStorageProvided")> _
     Function velvilix_ConnectorStorageProvided(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.ConnectorStorageProvided))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.ConnectorStorageProvidedUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.ConnectorStorageProvided))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.ConnectorStorageProvidedUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_VolumeOfField")> _
     Function velvilix_VolumeOfField(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.VolumeOfField))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.VolumeOfFieldUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.VolumeOfField))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.VolumeOfFieldUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_VolumeOfStone")> _
     Function velvilix_VolumeOfStone(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.VolumeOfStone))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.VolumeOfStoneUnits))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.VolumeOfStone))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.VolumeOfStoneUnits))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_TypeOfSystem")> _
     Function velvilix_TypeOfSystem(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.TypeOfSystem))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.TypeOfSystem))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_StorageRequired")> _
     Function velvilix_StorageRequired(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.StorageRequired))
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.StorageRequiredUnitOfMeasure))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.StorageRequired))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.StorageRequiredUnitOfMeasure))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_ChosenModel")> _
     Function velvilix_ChosenModel(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.ChosenModel))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.ChosenModel))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_CloseExcel")> _
@@ -323,7 +323,7 @@ Public Class velteza
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         ' Title of the materials list as a single string. velvilix_NewMaterialsList returns the
         ' rows themselves.
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, ExcelSettings.NewMaterialsListTitle))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, ExcelSettings.NewMaterialsListTitle))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_NewMaterialsList")> _
@@ -333,14 +333,14 @@ Public Class velteza
         Dim j As Integer
         Dim i As Integer
         ' Dimension 2 indexes rows and dimension 1 indexes columns. Each row becomes one nested
-        ' LISP list of strings between list-begin (5016) and list-end (5017). For example, an
-        ' array with bounds (0 To 2, 0 To 3) yields 4 sublists of 3 strings each.
+        ' LISP list of strings between ListBegin and ListEnd. For example, an array with bounds
+        ' (0 To 2, 0 To 3) yields 4 sublists of 3 strings each.
         For j = 0 To UBound(test, 2)
-            buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5016, -1))
+            buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1))
             For i = 0 To UBound(test, 1)
-                buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, test(i, j)))
+                buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, test(i, j)))
             Next i
-            buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5017, -1))
+            buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
         Next j
 
         Return buf
@@ -348,13 +348,13 @@ Public Class velteza
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_TitleScale")> _
     Function velvilix_TitleScale(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.TitleScale))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.TitleScale))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_TextDimHeight")> _
     Function velvilix_TextDimHeight(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, ExcelSettings.TextDimHeight))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, ExcelSettings.TextDimHeight))
         Return buf
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("testexcel")> _
@@ -365,7 +365,7 @@ Public Class velteza
         form.Close()
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         ' Always returns 1.0, whatever happens in the form.
-        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, 1.0))
+        buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, 1.0))
         Return buf
     End Function
 End Class

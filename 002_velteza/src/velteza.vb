@@ -242,7 +242,7 @@ Public Class velteza
     Public Function velvilix_BedWidth(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.BedWidth))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.BedWidth))
 
         Return rb
     End Function
@@ -251,7 +251,7 @@ Public Class velteza
     Public Function velvilix_BedLength(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.BedLength))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.BedLength))
 
         Return rb
     End Function
@@ -263,7 +263,7 @@ Public Class velteza
     Public Function velvilix_StoneDepthAbove(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.StoneDepthAbove))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.StoneDepthAbove))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.StoneDepthAboveUnits))
 
         Return rb
@@ -273,7 +273,7 @@ Public Class velteza
     Public Function velvilix_StoneDepthBelow(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.StoneDepthBelow))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.StoneDepthBelow))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.StoneDepthBelowUnits))
 
         Return rb
@@ -288,7 +288,7 @@ Public Class velteza
     Public Function velvilix_AdditionalStoneBorder(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.AdditionalStoneBorder))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.AdditionalStoneBorder))
 
         Return rb
     End Function
@@ -298,7 +298,7 @@ Public Class velteza
 
         Dim rb As New ResultBuffer()
         ' Counts are passed as reals, so Lisp receives them as real numbers.
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.NumberOfChambersLong))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.NumberOfChambersLong))
 
         Return rb
     End Function
@@ -307,7 +307,7 @@ Public Class velteza
     Public Function velvilix_NumberofChambersWide(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.NumberofChambersWide))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.NumberofChambersWide))
 
         Return rb
     End Function
@@ -315,7 +315,7 @@ Public Class velteza
     Public Function velvilix_ChamberLength(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ChamberLength))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ChamberLength))
 
         Return rb
     End Function
@@ -323,7 +323,7 @@ Public Class velteza
     Public Function velvilix_ChamberWidth(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ChamberWidth))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ChamberWidth))
 
         Return rb
     End Function
@@ -331,7 +331,7 @@ Public Class velteza
     Public Function velvilix_ChamberSpacing(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ChamberSpacing))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ChamberSpacing))
 
         Return rb
     End Function
@@ -340,7 +340,7 @@ Public Class velteza
     Public Function velvilix_ChamberLengthAdjustment(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ChamberLengthAdjustment))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ChamberLengthAdjustment))
 
 
         Return rb
@@ -350,7 +350,7 @@ Public Class velteza
     Public Function velvilix_StorageProvided(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.StorageProvided))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.StorageProvided))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.StorageProvidedUnitOfMeasure))
 
         Return rb
@@ -360,7 +360,7 @@ Public Class velteza
     Public Function velvilix_StoneStorageProvided(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.StoneStorageProvided))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.StoneStorageProvided))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.StoneStorageProvidedUnits))
 
         Return rb
@@ -370,7 +370,7 @@ Public Class velteza
     Public Function velvilix_ChamberStorageProvided(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ChamberStorageProvided))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ChamberStorageProvided))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.ChamberStorageProvidedUnits))
 
 
@@ -381,7 +381,7 @@ Public Class velteza
     Public Function velvilix_ConnectorStorageProvided(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.ConnectorStorageProvided))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.ConnectorStorageProvided))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.ConnectorStorageProvidedUnits))
         Return rb
     End Function
@@ -390,7 +390,7 @@ Public Class velteza
     Public Function velvilix_VolumeOfField(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.VolumeOfField))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.VolumeOfField))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.VolumeOfFieldUnits))
 
         Return rb
@@ -400,7 +400,7 @@ Public Class velteza
     Public Function velvilix_VolumeOfStone(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.VolumeOfStone))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.VolumeOfStone))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.VolumeOfStoneUnits))
 
         Return rb
@@ -419,7 +419,7 @@ Public Class velteza
     Public Function velvilix_StorageRequired(ByVal args As ResultBuffer) As ResultBuffer
 
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.StorageRequired))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.StorageRequired))
         rb.Add(New TypedValue(LispDataType.Text, ExcelSettings.StorageRequiredUnitOfMeasure))
 
         Return rb
@@ -472,14 +472,14 @@ Public Class velteza
     <LispFunction("velvilix_TitleScale")>
     Public Function velvilix_TitleScale(ByVal args As ResultBuffer) As ResultBuffer
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.TitleScale))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.TitleScale))
         Return rb
     End Function
 
     <LispFunction("velvilix_TextDimHeight")>
     Public Function velvilix_TextDimHeight(ByVal args As ResultBuffer) As ResultBuffer
         Dim rb As New ResultBuffer()
-        rb.Add(New TypedValue(LispDataType.Real, ExcelSettings.TextDimHeight))
+        rb.Add(New TypedValue(LispDataType.Double, ExcelSettings.TextDimHeight))
         Return rb
     End Function
 
@@ -494,7 +494,7 @@ Public Class velteza
 
         Dim rb As New ResultBuffer()
         ' Always returns 1.0, whatever the user did in the form.
-        rb.Add(New TypedValue(LispDataType.Real, 1.0))
+        rb.Add(New TypedValue(LispDataType.Double, 1.0))
 
         Return rb
     End Function

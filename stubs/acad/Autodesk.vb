@@ -25,6 +25,18 @@ Namespace Autodesk.AutoCAD.Runtime
         End Sub
     End Class
 
+    ''' <summary>The type codes of the values that pass between LISP and the plug-ins.</summary>
+    Public Enum LispDataType As Short
+        [Double] = 5001
+        Int16 = 5003
+        Text = 5005
+        Point3d = 5009
+        ListBegin = 5016
+        ListEnd = 5017
+        Nil = 5019
+        T_atom = 5021
+    End Enum
+
 End Namespace
 
 Namespace Autodesk.AutoCAD.Geometry
@@ -43,19 +55,6 @@ End Namespace
 
 Namespace Autodesk.AutoCAD.DatabaseServices
 
-    ''' <summary>The type codes of the values that pass between LISP and the plug-ins.</summary>
-    Public Enum LispDataType As Short
-        [Double] = 5001
-        Real = 5001
-        Int16 = 5003
-        Text = 5005
-        Point3d = 5009
-        ListBegin = 5016
-        ListEnd = 5017
-        Nil = 5019
-        T_atom = 5021
-    End Enum
-
     Public Structure TypedValue
         Public ReadOnly Property TypeCode As Short
         Public ReadOnly Property Value As Object
@@ -64,9 +63,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Me.TypeCode = typeCode
             ' LISP holds reals as doubles and integers as shorts, whatever type the caller hands in.
             Select Case typeCode
-                Case LispDataType.Double
+                Case Runtime.LispDataType.Double
                     Me.Value = CDbl(value)
-                Case LispDataType.Int16
+                Case Runtime.LispDataType.Int16
                     Me.Value = CShort(value)
                 Case Else
                     Me.Value = value

@@ -88,7 +88,7 @@ Module CommandLine
             ElseIf Regex.IsMatch(token, "^[-+]?\d+$") Then
                 args.Add(New TypedValue(LispDataType.Int16, Short.Parse(token, CultureInfo.InvariantCulture)))
             ElseIf Double.TryParse(token, NumberStyles.Float, CultureInfo.InvariantCulture, number) Then
-                args.Add(New TypedValue(LispDataType.Real, number))
+                args.Add(New TypedValue(LispDataType.Double, number))
             ElseIf token.ToUpperInvariant() = "T" Then
                 args.Add(New TypedValue(LispDataType.T_atom, True))
             Else
