@@ -48,8 +48,6 @@ Public Class ceResultBuffer
             End If
         Next
 
-        ListLength = CType(ListLength, Integer)
-
     End Function
 
     ''' <summary>

@@ -24,8 +24,6 @@ Public Class frmAbout
 
     ' args holds name, date pairs read two at a time, so its count must be even.
     While argsi <= iMaxArgs
-      Dim skipNext As Boolean = False
-
       lvItem = New ListViewItem(args.Item(argsi).ToString, 0)
 
       CopyText &= args.Item(argsi).ToString & " "

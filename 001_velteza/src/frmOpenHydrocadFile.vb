@@ -11,8 +11,7 @@ Public Class frmOpenHydrocadFile
         Dim tmpDialog As New OpenFileDialog
         tmpDialog.Title = "Select Export"
         If tmpDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
-        Dim tmpFile As String = tmpDialog.FileName
-        txtExcelFile.Text = tmpFile
+        txtExcelFile.Text = tmpDialog.FileName
     End Sub
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         ReturnValue = "OK"

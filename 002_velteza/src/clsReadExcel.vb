@@ -147,8 +147,7 @@ Public Class clsReadExcel
     Public Property BedWidth() As Double
         Get
             Dim cell_name = INISettings.BedWidthCell
-            Dim value = ExcelWorkSheet.Range(cell_name).value
-            Return value
+            Return ExcelWorkSheet.Range(cell_name).value
         End Get
         Set(ByVal value As Double)
             Dim cell_name = INISettings.BedWidthCell

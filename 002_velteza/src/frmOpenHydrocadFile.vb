@@ -4,15 +4,12 @@ Public Class frmOpenHydrocadFile
     ''' </summary>
     Public ReturnValue = "CANCEL"
     Private Sub cmdSelectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectFile.Click
-        Dim myexcelfile As String
         Dim OpenFileDialog As OpenFileDialog = New OpenFileDialog
 
         OpenFileDialog.Title = "Select Export"
         If OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            myexcelfile = OpenFileDialog.FileName
-
-            txtExcelFile.Text = myexcelfile
+            txtExcelFile.Text = OpenFileDialog.FileName
         Else
             Exit Sub
         End If
