@@ -431,33 +431,32 @@ Public Class clsReadExcel
         Get
 
             Dim CellName As String = INISettings.ChamberWidthCell
-            Dim CellName2 As String = INISettings.ChamberWidthUnitOfMeasureCell
+            Dim UnitCellName As String = INISettings.ChamberWidthUnitOfMeasureCell
 
             ' Widths given in mm or cm become metres and inches become feet; any other unit is
             ' returned unchanged. Example: 1295 mm gives 1.295 and 51 inches gives 4.25.
-            Dim TempDbl As Double = ExcelWorkSheet.Range(CellName).Value
-            ' This local hides the class field; the unit comes from the width's own unit cell, not
-            ' from the sheet-wide units cell.
-            Dim UnitOfMeasure As String = ExcelWorkSheet.Range(CellName2).Value & ""
+            Dim Width As Double = ExcelWorkSheet.Range(CellName).Value
+            ' The unit comes from the width's own unit cell, not from the sheet-wide units cell.
+            Dim WidthUnit As String = ExcelWorkSheet.Range(UnitCellName).Value & ""
 
             ' ToLower makes the unit match case-insensitive, so "MM" and "Inches" are converted
             ' too.
-            If UnitOfMeasure.ToLower = "mm" Then
+            If WidthUnit.ToLower = "mm" Then
 
-                Return TempDbl / 1000
+                Return Width / 1000
 
-            ElseIf UnitOfMeasure.ToLower = "cm" Then
+            ElseIf WidthUnit.ToLower = "cm" Then
 
-                Return TempDbl / 100
+                Return Width / 100
 
-            ElseIf UnitOfMeasure.ToLower = "inches" Then
+            ElseIf WidthUnit.ToLower = "inches" Then
 
-                Return TempDbl / 12
+                Return Width / 12
 
             Else
 
 
-                Return TempDbl
+                Return Width
 
 
             End If
@@ -893,74 +892,74 @@ Public Class clsReadExcel
         Dim Row As Integer = INISettings.NewMaterialList1StartRow
 
 
-        Dim Column1 As String = INISettings.NewMaterialList1NameColumn.ToUpper
-        Dim Column2 As String = INISettings.NewMaterialList1QuantityColumn.ToUpper
-        Dim Column3 As String = INISettings.NewMaterialList1UnitsColumn.ToUpper
+        Dim NameColumn As String = INISettings.NewMaterialList1NameColumn.ToUpper
+        Dim QuantityColumn As String = INISettings.NewMaterialList1QuantityColumn.ToUpper
+        Dim UnitColumn As String = INISettings.NewMaterialList1UnitsColumn.ToUpper
 
-        Dim TempStr As String
+        Dim Name As String
 
         Dim CellName As String
 
-        Dim TempStr2 As String
+        Dim Quantity As String
 
-        Dim TempStr3 As String
+        Dim Unit As String
 
-        Dim TempSArr(,) As String
+        Dim Materials(,) As String
 
         Dim LoopCond As Boolean = True
 
         ' Items run along the second dimension because ReDim Preserve can only grow the last one.
         ' Row 0 holds the name, row 1 the quantity, row 2 the units. With no rows in either list,
         ' one column remains with all three entries Nothing.
-        ReDim TempSArr(2, 0)
+        ReDim Materials(2, 0)
 
         Do While LoopCond
 
-            CellName = Column1 & Row
+            CellName = NameColumn & Row
 
             ' Text returns the cell as displayed, so quantities keep their sheet formatting, such
             ' as "1,250".
-            TempStr = ExcelWorkSheet.Range(CellName).Text
+            Name = ExcelWorkSheet.Range(CellName).Text
 
-            If TempStr Is Nothing Then
+            If Name Is Nothing Then
 
-                TempStr = ""
-
-            End If
-
-            CellName = Column2 & Row
-
-            TempStr2 = ExcelWorkSheet.Range(CellName).Text
-
-            If TempStr2 Is Nothing Then
-
-                TempStr2 = ""
+                Name = ""
 
             End If
 
-            CellName = Column3 & Row
+            CellName = QuantityColumn & Row
 
-            TempStr3 = ExcelWorkSheet.Range(CellName).Text
+            Quantity = ExcelWorkSheet.Range(CellName).Text
 
-            If TempStr3 Is Nothing Then
+            If Quantity Is Nothing Then
 
-                TempStr3 = ""
+                Quantity = ""
+
+            End If
+
+            CellName = UnitColumn & Row
+
+            Unit = ExcelWorkSheet.Range(CellName).Text
+
+            If Unit Is Nothing Then
+
+                Unit = ""
 
             End If
 
             ' A row ends the list only when both name and quantity are blank; a units entry alone
             ' does not keep the scan going.
-            If TempStr = "" And TempStr2 = "" Then
+            If Name = "" And Quantity = "" Then
 
                 LoopCond = False
 
             Else
 
-                ReDim Preserve TempSArr(2, Idx)
+                ReDim Preserve Materials(2, Idx)
 
-                TempSArr(0, Idx) = TempStr
-                TempSArr(1, Idx) = TempStr2
-                TempSArr(2, Idx) = TempStr3
+                Materials(0, Idx) = Name
+                Materials(1, Idx) = Quantity
+                Materials(2, Idx) = Unit
 
 
 
@@ -976,77 +975,77 @@ Public Class clsReadExcel
         ' Idx is not reset, so the second list is appended after the first one.
         Row = INISettings.NewMaterialList2StartRow
 
-        Column1 = INISettings.NewMaterialList2NameColumn.ToUpper
-        Column2 = INISettings.NewMaterialList2QuantityColumn.ToUpper
-        Column3 = INISettings.NewMaterialList2UnitsColumn.ToUpper
+        NameColumn = INISettings.NewMaterialList2NameColumn.ToUpper
+        QuantityColumn = INISettings.NewMaterialList2QuantityColumn.ToUpper
+        UnitColumn = INISettings.NewMaterialList2UnitsColumn.ToUpper
 
         LoopCond = True
 
         Do While LoopCond
 
-            CellName = Column1 & Row
+            CellName = NameColumn & Row
 
-            TempStr = ExcelWorkSheet.Range(CellName).Text
+            Name = ExcelWorkSheet.Range(CellName).Text
 
-            If TempStr Is Nothing Then
+            If Name Is Nothing Then
 
-                TempStr = ""
+                Name = ""
 
             End If
 
             ' Names are matched after trimming and replaced with the full feed connector name; all
             ' other names keep their original spacing.
-            If TempStr.Trim = "HVLV FC-24" Then
+            If Name.Trim = "HVLV FC-24" Then
 
 
-                TempStr = "HVLV FC-24 FEED CONNECTOR"
-
-            End If
-
-            If TempStr.Trim = "HVLV SFCx2" Then
-
-                TempStr = "HVLV SFCx2 FEED CONNECTOR"
+                Name = "HVLV FC-24 FEED CONNECTOR"
 
             End If
 
-            If TempStr.Trim = "HVLV F-110x4" Then
+            If Name.Trim = "HVLV SFCx2" Then
 
-                TempStr = "HVLV F-110x4 FEED CONNECTOR"
+                Name = "HVLV SFCx2 FEED CONNECTOR"
+
+            End If
+
+            If Name.Trim = "HVLV F-110x4" Then
+
+                Name = "HVLV F-110x4 FEED CONNECTOR"
 
             End If
 
 
-            CellName = Column2 & Row
+            CellName = QuantityColumn & Row
 
-            TempStr2 = ExcelWorkSheet.Range(CellName).Text
+            Quantity = ExcelWorkSheet.Range(CellName).Text
 
-            If TempStr2 Is Nothing Then
+            If Quantity Is Nothing Then
 
-                TempStr2 = ""
-
-            End If
-
-            CellName = Column3 & Row
-
-            TempStr3 = ExcelWorkSheet.Range(CellName).Text
-
-            If TempStr3 Is Nothing Then
-
-                TempStr3 = ""
+                Quantity = ""
 
             End If
 
-            If TempStr = "" And TempStr2 = "" Then
+            CellName = UnitColumn & Row
+
+            Unit = ExcelWorkSheet.Range(CellName).Text
+
+            If Unit Is Nothing Then
+
+                Unit = ""
+
+            End If
+
+            If Name = "" And Quantity = "" Then
 
                 LoopCond = False
 
             Else
 
-                ReDim Preserve TempSArr(2, Idx)
+                ReDim Preserve Materials(2, Idx)
 
-                TempSArr(0, Idx) = TempStr
-                TempSArr(1, Idx) = TempStr2
-                TempSArr(2, Idx) = TempStr3
+                Materials(0, Idx) = Name
+                Materials(1, Idx) = Quantity
+                Materials(2, Idx) = Unit
 
                 Idx += 1
 
@@ -1057,7 +1056,7 @@ Public Class clsReadExcel
         Loop
 
 
-        Return TempSArr
+        Return Materials
 
     End Function
 

@@ -92,8 +92,8 @@ Public Class velteza
     <Autodesk.AutoCAD.Runtime.LispFunction("testemail")> _
         Function testemail(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         ' Returns Nothing (nil in LISP) after the form closes, whatever the user entered.
-        Dim test As New frmRegisterEmail
-        test.ShowDialog()
+        Dim form As New frmRegisterEmail
+        form.ShowDialog()
         Return Nothing
     End Function
     <Autodesk.AutoCAD.Runtime.LispFunction("VelvilixHydrocad")> _
@@ -329,16 +329,16 @@ Public Class velteza
     <Autodesk.AutoCAD.Runtime.LispFunction("velvilix_NewMaterialsList")> _
     Function velvilix_NewMaterialsList(ByVal args As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim buf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        Dim test(,) As String = ExcelSettings.NewMaterialsList
+        Dim materials(,) As String = ExcelSettings.NewMaterialsList
         Dim j As Integer
         Dim i As Integer
         ' Dimension 2 indexes rows and dimension 1 indexes columns. Each row becomes one nested
         ' LISP list of strings between ListBegin and ListEnd. For example, an array with bounds
         ' (0 To 2, 0 To 3) yields 4 sublists of 3 strings each.
-        For j = 0 To UBound(test, 2)
+        For j = 0 To UBound(materials, 2)
             buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1))
-            For i = 0 To UBound(test, 1)
-                buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, test(i, j)))
+            For i = 0 To UBound(materials, 1)
+                buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, materials(i, j)))
             Next i
             buf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
         Next j

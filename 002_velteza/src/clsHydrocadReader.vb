@@ -149,34 +149,34 @@ Public Class clsHydrocadReader
         End If
 
         'Effective Size = 18.0 x 8 x 140 cf => 18.0" x 8 x 77.78"L => 4.63'W x 6.48'L 		
-        Dim pattern1 As System.Text.RegularExpressions.Regex
+        Dim pattern As System.Text.RegularExpressions.Regex
         If MetricOrImperial = "metric" Then
-            pattern1 = New System.Text.RegularExpressions.Regex("Effective Size\s*=.*x\s?([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)(.*)=>.*x\s(.*)\s?mL", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            pattern = New System.Text.RegularExpressions.Regex("Effective Size\s*=.*x\s?([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)(.*)=>.*x\s(.*)\s?mL", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Else
             ' Group 3 is the length just before 'L. For "... => 4.63'W x 6.48'L", ChamberLength
             ' becomes 6.48.
-            pattern1 = New System.Text.RegularExpressions.Regex("Effective Size\s*=.*x\s?([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)(.*)=>.*x\s(.*)\s?'L", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            pattern = New System.Text.RegularExpressions.Regex("Effective Size\s*=.*x\s?([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)(.*)=>.*x\s(.*)\s?'L", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
 
-        Dim match1 As System.Text.RegularExpressions.Match = pattern1.Match(sline)
-        If match1.Success Then
-            ChamberLength = Decimal.Parse(match1.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
+        Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
+        If match.Success Then
+            ChamberLength = Decimal.Parse(match.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
         End If
     End Sub
     Public Sub OverallSizeLine(ByVal sline As String)
         'Overall Size = 20.25"W x 10.75'W with 0.75' Overlap
-        Dim pattern2 As System.Text.RegularExpressions.Regex
+        Dim pattern As System.Text.RegularExpressions.Regex
         If MetricOrImperial = "metric" Then
             ' In metric reports the width is in mm and the overlap in m.
-            pattern2 = New System.Text.RegularExpressions.Regex("Overall Size\s*=\s([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s?mmW.*with\s(.*)\s?m\s?Overlap", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            pattern = New System.Text.RegularExpressions.Regex("Overall Size\s*=\s([0-9](?:\d{0,2})(?:,\d{3})*(?:\.\d*[0-9])?|0?\.\d*[0-9]|0)\s?mmW.*with\s(.*)\s?m\s?Overlap", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Else
             ' For "Overall Size = 20.25"W x 10.75'W with 0.75' Overlap", group 1 is 20.25, so
             ' ChamberWidth = 20.25 in inches.
-            pattern2 = New System.Text.RegularExpressions.Regex("Overall Size\s*=.*\s(.*)""W.*\s(.*)'\s?Overlap", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            pattern = New System.Text.RegularExpressions.Regex("Overall Size\s*=.*\s(.*)""W.*\s(.*)'\s?Overlap", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
-        Dim match2 As System.Text.RegularExpressions.Match = pattern2.Match(sline)
-        If match2.Success Then
-            ChamberWidth = Decimal.Parse(match2.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+        Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
+        If match.Success Then
+            ChamberWidth = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             ' The spacing starts as the chamber width, and a later C-C Row Spacing line replaces
             ' it.
             ChamberSpacingCenterToCenterSpacing = ChamberWidth
@@ -221,8 +221,8 @@ Public Class clsHydrocadReader
     ''' </summary>
     Public Sub ChambersRow0(ByVal sline As String)
         '4 Chambers/Row + 0.67' End Stone = 37' Base Length 
-        Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(.*)\s*Chambers/Row.*\s\+?(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
+        Dim pattern As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(.*)\s*Chambers/Row.*\s\+?(\d+\.?\d+)\s?(.*)End Stone.*\s+(\d+\.?\d+)\s?(.*)Base Length", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
             MaxColumns = Int32.Parse(match.Groups(1).Value)
             EndStone = Decimal.Parse(match.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
@@ -237,8 +237,8 @@ Public Class clsHydrocadReader
     ''' </summary>
     Public Sub ChambersRow1(ByVal sline As String)
         '6 Rows x 1.17' + 1.17' Side Stone x 2 = 18.33' Base Width 
-        Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(\d+) Rows.*\+\s(\d+\.?\d+)\s?(.*)Side Stone.*\s(\d+\.?\d+)\s?(.*) Base Width", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
+        Dim pattern As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(\d+) Rows.*\+\s(\d+\.?\d+)\s?(.*)Side Stone.*\s(\d+\.?\d+)\s?(.*) Base Width", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
             MaxRows = Int32.Parse(match.Groups(1).Value)
             SideStone = Decimal.Parse(match.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)
@@ -249,8 +249,8 @@ Public Class clsHydrocadReader
     End Sub
     Public Sub ChambersRow2(ByVal sline As String)
         '1.00' Base +  3.21' Chamber Height + 1.00' Cover = 5.21' Field Height 
-        Dim pattern2 As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(\d+\.?\d+)\s?(.*) Base.*\s(\d+\.?\d+)\s?(.*) Chamber Height.*\s(\d+\.?\d+)\s?(.*) Cover.*\s(\d+\.?\d+)\s?(.*) Field Height", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        Dim match As System.Text.RegularExpressions.Match = pattern2.Match(sline)
+        Dim pattern As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("(\d+\.?\d+)\s?(.*) Base.*\s(\d+\.?\d+)\s?(.*) Chamber Height.*\s(\d+\.?\d+)\s?(.*) Cover.*\s(\d+\.?\d+)\s?(.*) Field Height", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim match As System.Text.RegularExpressions.Match = pattern.Match(sline)
         If match.Success Then
             StoneDepthBelow = Decimal.Parse(match.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
             StoneDepthBelowUnits = match.Groups(2).Value

@@ -1,7 +1,7 @@
 Public Class frmAbout
     Dim CopyText As String
     Public Sub Info(ByVal args As ArrayList)
-        Dim Item_Renamed As System.Windows.Forms.ListViewItem = Nothing
+        Dim lvItem As System.Windows.Forms.ListViewItem = Nothing
         Dim Last As Integer
         Dim i As Integer
 
@@ -9,34 +9,33 @@ Public Class frmAbout
         If args.Count < 1 Then Exit Sub
         Last = args.Count - 1
         i = 0
-        Item_Renamed = New System.Windows.Forms.ListViewItem("Version Number", 0)
-        Item_Renamed.SubItems.Add("2.6")
+        lvItem = New System.Windows.Forms.ListViewItem("Version Number", 0)
+        lvItem.SubItems.Add("2.6")
         ' CopyText is only appended to, so each Info call adds after earlier lines.
         CopyText = CopyText & "Version Number V 2.6" & vbCrLf
-        cboDetails.Items.Add(Item_Renamed)
+        cboDetails.Items.Add(lvItem)
         ' args holds name/date pairs, so each pass consumes two entries and the count must be
         ' even.
         Do Until i > Last
-            Dim found As Boolean = False
-            Item_Renamed = New System.Windows.Forms.ListViewItem(args(i).ToString, 0)
+            lvItem = New System.Windows.Forms.ListViewItem(args(i).ToString, 0)
 
             CopyText = CopyText & args(i).ToString & " "
             i = i + 1
-            Item_Renamed.SubItems.Add(args(i).ToString)
+            lvItem.SubItems.Add(args(i).ToString)
             CopyText = CopyText & args(i).ToString & vbCrLf
 
-            cboDetails.Items.Add(Item_Renamed)
+            cboDetails.Items.Add(lvItem)
             i = i + 1
         Loop
         Dim executingAsm As System.Reflection.AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName()
 
         Dim CodeBase As String = executingAsm.CodeBase
         CodeBase = CodeBase.Substring(8)
-        Item_Renamed = New System.Windows.Forms.ListViewItem(CodeBase, 0)
+        lvItem = New System.Windows.Forms.ListViewItem(CodeBase, 0)
         CopyText = CopyText & CodeBase & " "
-        Item_Renamed.SubItems.Add(IO.File.GetLastWriteTime(CodeBase))
+        lvItem.SubItems.Add(IO.File.GetLastWriteTime(CodeBase))
         CopyText = CopyText & IO.File.GetLastWriteTime(CodeBase) & vbCrLf
-        cboDetails.Items.Add(Item_Renamed)
+        cboDetails.Items.Add(lvItem)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
